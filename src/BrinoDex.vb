@@ -1,0 +1,168 @@
+Imports System.IO
+Imports System.Threading
+
+Public Class BrinoDex
+    Public List As New List(Of String)
+    Public Path As String = IO.Path.GetDirectoryName(Application.ExecutablePath)
+    Public Random As New Random
+    Public WithEvents Timer As New System.Windows.Forms.Timer
+
+    Private Sub TecFrame_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        Timer.Interval = 1
+        Timer.Start()
+    End Sub
+
+    Private Sub NameLabel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NameLabel.Click
+        Process.Start(NameLabel.Text)
+    End Sub
+
+    Public Sub DoSleep(Optional ByVal Time As Double = 1)
+        If Time = 0 Then
+            Application.DoEvents()
+        Else
+            Dim DT As Date = Now
+            ' Converts seconds to ticks of 100 ns, so 0.1 s waits 1,000,000 ticks; the minimum of
+            ' 1 tick keeps a positive wait.
+            Time = Math.Max(1, Time * 1000 * 10 * 1000)
+            Do While Now.Subtract(DT).Ticks < Time
+                Application.DoEvents()
+                Thread.Sleep(10)
+            Loop
+        End If
+    End Sub
+
+    Private Sub Timer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer.Tick
+        ' Stopped so no tick can start another round while DoSleep pumps messages; restarted when
+        ' the round ends.
+        Timer.Stop()
+
+        ' Refills once every folder has been used; folders without PNG files are never picked.
+        If List.Count = 0 Then
+            For Each Folder As String In Directory.GetDirectories(Path)
+                If 0 <> Directory.GetFiles(Folder, "*.png").Count Then
+                    List.Add(Folder)
+                End If
+            Next
+        End If
+        Dim A As Integer = Random.Next(List.Count)
+        Dim B As String = IO.Path.GetFileNameWithoutExtension(List(A))
+        List.RemoveAt(A)
+
+        Dim Imgs As String() = Directory.GetFiles(Path & "\" & B, "*.png")
+        Dim ImgsList As New List(Of String)
+        Dim Items As New List(Of cItem)
+
+        For I As Integer = 0 To 4
+            ' A folder with fewer than five pictures is reused from the start, so pictures can
+            ' repeat.
+            If ImgsList.Count = 0 Then
+                For Each j As String In Imgs
+                    ImgsList.Add(j)
+                Next
+            End If
+            A = Random.Next(ImgsList.Count)
+            Dim x As New Bitmap(ImgsList(A))
+            ' The top-left pixel colour counts as background.
+            x.MakeTransparent(x.GetPixel(0, 0))
+            Dim Sp As String() = Split(ImgsList(A), "_")
+            ' Guarantees Sp(1) exists; the label is the text after the first underscore in the
+            ' full path, e.g. "3_Alpha.png" gives "Alpha".
+            ReDim Preserve Sp(1)
+            x.Tag = IO.Path.GetFileNameWithoutExtension(Sp(1))
+            ' Lanes sit 0.32 apart: I = 0 gives 0.64 and I = 4 gives -0.64.
+            Items.Add(New cItem(x, 0.15, -0.9, (-(I - 2)) * 0.32))
+            ImgsList.RemoveAt(A)
+        Next
+
+        Dim Bmp2 As New Bitmap(10, 10)
+
+        Dim D As Double = -1
+        ' Three phases: 50 still frames, 200 racing frames, then 50 frames holding the finish.
+        For Q As Integer = 0 To 2
+            Dim max As Integer
+            Select Case Q
+                Case 0 : max = 50
+                Case 1 : max = 200
+                Case 2 : max = 50
+            End Select
+            For I As Integer = 0 To max - 1
+                If Bmp2.Width <> PictureBox.Width Or Bmp2.Height <> PictureBox.Height Then
+                    ' Cleared before disposal so the box never paints a disposed bitmap.
+                    PictureBox.Image = Nothing
+                    Bmp2.Dispose()
+                    Bmp2 = New Bitmap(PictureBox.Width, PictureBox.Height)
+                End If
+
+                Dim DD As Double = CDbl(I) / CDbl(max) * 10
+                StatusLabel.Text = B & ":" & Format(DD, "0")
+
+                If Q = 1 Then
+                    For Each ii As cItem In Items
+                        With ii
+                            .Pos += Random.NextDouble / 50
+                            D = Math.Max(D, ii.Pos)
+                        End With
+                    Next
+
+                    For Each ii As cItem In Items
+                        With ii
+                            DD = CDbl(I) / CDbl(max) * 1.8 - 0.9
+                            ' The leader sweeps from -0.9 to 0.891; the others trail by their gap.
+                            .PosX = DD - (D - ii.Pos)
+                        End With
+                    Next
+                End If
+
+                Using g As Graphics = Graphics.FromImage(Bmp2)
+                    g.FillRectangle(SystemBrushes.Control, New Rectangle(0, 0, Bmp2.Width, Bmp2.Height))
+
+                    For Each ii As cItem In Items
+                        ' Exact equality holds because D is copied from a Pos; tied items are all
+                        ' circled.
+                        ii.Draw(g, Bmp2, D = ii.Pos)
+                        If D = ii.Pos Then StatusLabel.Text = B & ":" & ii.Image.Tag
+                    Next
+                End Using
+                PictureBox.Image = Bmp2
+                DoSleep(0.1)
+            Next
+        Next
+        For Each i2 As cItem In Items
+            i2.Image.Dispose()
+        Next
+        Bmp2.Dispose()
+        Timer.Start()
+    End Sub
+
+    Public Class cItem
+        Public Image As Bitmap
+        Public Size As Double
+        Public PosX As Double
+        Public PosY As Double
+        Public Angle As Double
+        Public Pos As Double
+        Public Sub New(ByVal Image As Bitmap, ByVal Size As Double, ByVal PosX As Double, ByVal PosY As Double)
+            Me.Image = Image
+            Me.Size = Size
+            Me.PosX = PosX
+            Me.PosY = PosY
+        End Sub
+        Public Sub Draw(ByVal g As Graphics, ByVal Bitmap As Bitmap, ByVal Flag As Boolean)
+            Dim Min As Integer = Math.Min(Bitmap.Width, Bitmap.Height)
+            Dim Max As Integer = Math.Min(Me.Image.Width, Me.Image.Height)
+            ' The picture's shorter side becomes Size times the canvas's shorter side.
+            Dim wW As Integer = Min * Me.Size * (Me.Image.Width / Max)
+            Dim hH As Integer = Min * Me.Size * (Me.Image.Height / Max)
+            Dim pX As Integer = Me.PosX * (Bitmap.Width / 2) + Bitmap.Width / 2
+            ' Negated so a positive PosY is drawn above the centre.
+            Dim pY As Integer = -Me.PosY * (Bitmap.Height / 2) + Bitmap.Height / 2
+            g.DrawImage(Me.Image, New RectangleF(pX - wW / 2, pY - hH / 2, wW, hH), New RectangleF(0, 0, Me.Image.Width, Me.Image.Height), GraphicsUnit.Pixel)
+            If Flag Then
+                Using p As New Pen(Color.Red, 3)
+                    g.DrawEllipse(p, New RectangleF(pX - wW / 2, pY - hH / 2, wW, hH))
+                End Using
+            End If
+        End Sub
+    End Class
+
+End Class
