@@ -45,10 +45,10 @@ Public Class BrinoDex
             Next
         End If
         Dim A As Integer = Random.Next(List.Count)
-        Dim B As String = IO.Path.GetFileNameWithoutExtension(List(A))
+        Dim B As String = IO.Path.GetFileName(List(A))
         List.RemoveAt(A)
 
-        Dim Imgs As String() = Directory.GetFiles(Path & "\" & B, "*.png")
+        Dim Imgs As String() = Directory.GetFiles(IO.Path.Combine(Path, B), "*.png")
         Dim ImgsList As New List(Of String)
         Dim Items As New List(Of cItem)
 
@@ -64,9 +64,9 @@ Public Class BrinoDex
             Dim x As New Bitmap(ImgsList(A))
             ' The top-left pixel colour counts as background.
             x.MakeTransparent(x.GetPixel(0, 0))
-            Dim Sp As String() = Split(ImgsList(A), "_")
+            Dim Sp As String() = Split(IO.Path.GetFileName(ImgsList(A)), "_")
             ' Guarantees Sp(1) exists; the label is the text after the first underscore in the
-            ' full path, e.g. "3_Alpha.png" gives "Alpha".
+            ' file name, e.g. "3_Alpha.png" gives "Alpha".
             ReDim Preserve Sp(1)
             x.Tag = IO.Path.GetFileNameWithoutExtension(Sp(1))
             ' Lanes sit 0.32 apart: I = 0 gives 0.64 and I = 4 gives -0.64.
