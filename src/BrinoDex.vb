@@ -44,6 +44,8 @@ Public Class BrinoDex
                 End If
             Next
         End If
+        ' With no folder of PNG files no round runs, and the timer stays stopped.
+        If List.Count = 0 Then Exit Sub
         Dim A As Integer = Random.Next(List.Count)
         Dim B As String = IO.Path.GetFileName(List(A))
         List.RemoveAt(A)
@@ -86,7 +88,9 @@ Public Class BrinoDex
                 Case 2 : max = 50
             End Select
             For I As Integer = 0 To max - 1
-                If Bmp2.Width <> PictureBox.Width Or Bmp2.Height <> PictureBox.Height Then
+                ' A minimized window leaves the box zero-sized, which no bitmap can be: the last
+                ' bitmap is kept.
+                If (Bmp2.Width <> PictureBox.Width Or Bmp2.Height <> PictureBox.Height) And PictureBox.Width > 0 And PictureBox.Height > 0 Then
                     ' Cleared before disposal so the box never paints a disposed bitmap.
                     PictureBox.Image = Nothing
                     Bmp2.Dispose()
@@ -130,6 +134,7 @@ Public Class BrinoDex
         For Each i2 As cItem In Items
             i2.Image.Dispose()
         Next
+        PictureBox.Image = Nothing
         Bmp2.Dispose()
         Timer.Start()
     End Sub

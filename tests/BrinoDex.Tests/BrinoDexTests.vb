@@ -70,6 +70,14 @@ Public Class BrinoDexTests
                 Loop
                 Seen.Add(Form.StatusLabel.Text)
                 Assert.Equal(2 - Round, Form.List.Count)
+                If Round = 1 Then
+                    ' Repaints the box after the round, then zeroes it as minimizing does on Windows.
+                    Using Shot As New Bitmap(Form.PictureBox.Width, Form.PictureBox.Height)
+                        Form.PictureBox.DrawToBitmap(Shot, New Rectangle(0, 0, Shot.Width, Shot.Height))
+                    End Using
+                    Form.PictureBox.Dock = DockStyle.None
+                    Form.PictureBox.Size = Size.Empty
+                End If
             Next
             Form.Timer.Stop()
         End Using
