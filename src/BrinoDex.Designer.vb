@@ -23,7 +23,7 @@ Partial Class BrinoDex
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(BrinoDex))
-        Me.NameLabel = New System.Windows.Forms.ToolStripStatusLabel
+        Me.SiteLabel = New System.Windows.Forms.ToolStripStatusLabel
         Me.StatusStrip = New System.Windows.Forms.StatusStrip
         Me.StatusLabel = New System.Windows.Forms.ToolStripStatusLabel
         Me.ToolStrip = New System.Windows.Forms.ToolStrip
@@ -32,15 +32,15 @@ Partial Class BrinoDex
         CType(Me.PictureBox, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'NameLabel
+        'SiteLabel
         '
-        Me.NameLabel.Name = "NameLabel"
-        Me.NameLabel.Size = New System.Drawing.Size(77, 17)
-        Me.NameLabel.Text = "http://site.example/"
+        Me.SiteLabel.Name = "SiteLabel"
+        Me.SiteLabel.Size = New System.Drawing.Size(77, 17)
+        Me.SiteLabel.Text = "http://site.example/"
         '
         'StatusStrip
         '
-        Me.StatusStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusLabel, Me.NameLabel})
+        Me.StatusStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.StatusLabel, Me.SiteLabel})
         Me.StatusStrip.Location = New System.Drawing.Point(0, 377)
         Me.StatusStrip.Name = "StatusStrip"
         Me.StatusStrip.Size = New System.Drawing.Size(645, 22)
@@ -89,7 +89,7 @@ Partial Class BrinoDex
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents NameLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SiteLabel As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
     Friend WithEvents StatusLabel As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStrip As System.Windows.Forms.ToolStrip

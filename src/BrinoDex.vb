@@ -7,13 +7,13 @@ Public Class BrinoDex
     Public Random As New Random
     Public WithEvents Timer As New System.Windows.Forms.Timer
 
-    Private Sub TecFrame_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub BrinoDex_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Timer.Interval = 1
         Timer.Start()
     End Sub
 
-    Private Sub NameLabel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NameLabel.Click
-        Process.Start(NameLabel.Text)
+    Private Sub SiteLabel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SiteLabel.Click
+        Process.Start(SiteLabel.Text)
     End Sub
 
     Public Sub DoSleep(Optional ByVal Time As Double = 1)

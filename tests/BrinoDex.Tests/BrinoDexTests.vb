@@ -36,8 +36,8 @@ Public Class BrinoDexTests
         Using Form As New BrinoDex.BrinoDex
             Form.Show()
             Form.Timer.Stop()
-            Form.NameLabel.Text = Script
-            Form.NameLabel.PerformClick()
+            Form.SiteLabel.Text = Script
+            Form.SiteLabel.PerformClick()
         End Using
         Dim Waited As Stopwatch = Stopwatch.StartNew()
         Do Until IO.File.Exists(Marker) OrElse Waited.Elapsed.TotalSeconds > 10
