@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Threading
 
 Public Class BrinoDex
-    Public List As New List(Of String)
+    Public Folders As New List(Of String)
     Public Path As String = IO.Path.GetDirectoryName(Application.ExecutablePath)
     Public Random As New Random
     Public WithEvents Timer As New System.Windows.Forms.Timer
@@ -37,20 +37,20 @@ Public Class BrinoDex
         Timer.Stop()
 
         ' Refills once every folder has been used; folders without PNG files are never picked.
-        If List.Count = 0 Then
+        If Folders.Count = 0 Then
             For Each Folder As String In Directory.GetDirectories(Path)
                 If 0 <> Directory.GetFiles(Folder, "*.png").Count Then
-                    List.Add(Folder)
+                    Folders.Add(Folder)
                 End If
             Next
         End If
         ' With no folder of PNG files no round runs, and the timer stays stopped.
-        If List.Count = 0 Then Exit Sub
-        Dim A As Integer = Random.Next(List.Count)
-        Dim B As String = IO.Path.GetFileName(List(A))
-        List.RemoveAt(A)
+        If Folders.Count = 0 Then Exit Sub
+        Dim Index As Integer = Random.Next(Folders.Count)
+        Dim FolderName As String = IO.Path.GetFileName(Folders(Index))
+        Folders.RemoveAt(Index)
 
-        Dim Imgs As String() = Directory.GetFiles(IO.Path.Combine(Path, B), "*.png")
+        Dim Imgs As String() = Directory.GetFiles(IO.Path.Combine(Path, FolderName), "*.png")
         Dim ImgsList As New List(Of String)
         Dim Items As New List(Of cItem)
 
@@ -58,84 +58,84 @@ Public Class BrinoDex
             ' A folder with fewer than five pictures is reused from the start, so pictures can
             ' repeat.
             If ImgsList.Count = 0 Then
-                For Each j As String In Imgs
-                    ImgsList.Add(j)
+                For Each File As String In Imgs
+                    ImgsList.Add(File)
                 Next
             End If
-            A = Random.Next(ImgsList.Count)
-            Dim x As New Bitmap(ImgsList(A))
+            Index = Random.Next(ImgsList.Count)
+            Dim Picture As New Bitmap(ImgsList(Index))
             ' The top-left pixel colour counts as background.
-            x.MakeTransparent(x.GetPixel(0, 0))
-            Dim Sp As String() = Split(IO.Path.GetFileName(ImgsList(A)), "_")
-            ' Guarantees Sp(1) exists; the label is the text after the first underscore in the
+            Picture.MakeTransparent(Picture.GetPixel(0, 0))
+            Dim Parts As String() = Split(IO.Path.GetFileName(ImgsList(Index)), "_")
+            ' Guarantees Parts(1) exists; the label is the text after the first underscore in the
             ' file name, e.g. "3_Alpha.png" gives "Alpha".
-            ReDim Preserve Sp(1)
-            x.Tag = IO.Path.GetFileNameWithoutExtension(Sp(1))
+            ReDim Preserve Parts(1)
+            Picture.Tag = IO.Path.GetFileNameWithoutExtension(Parts(1))
             ' Lanes sit 0.32 apart: I = 0 gives 0.64 and I = 4 gives -0.64.
-            Items.Add(New cItem(x, 0.15, -0.9, (-(I - 2)) * 0.32))
-            ImgsList.RemoveAt(A)
+            Items.Add(New cItem(Picture, 0.15, -0.9, (-(I - 2)) * 0.32))
+            ImgsList.RemoveAt(Index)
         Next
 
-        Dim Bmp2 As New Bitmap(10, 10)
+        Dim Canvas As New Bitmap(10, 10)
 
-        Dim D As Double = -1
+        Dim Lead As Double = -1
         ' Three phases: 50 still frames, 200 racing frames, then 50 frames holding the finish.
-        For Q As Integer = 0 To 2
-            Dim max As Integer
-            Select Case Q
-                Case 0 : max = 50
-                Case 1 : max = 200
-                Case 2 : max = 50
+        For Phase As Integer = 0 To 2
+            Dim Frames As Integer
+            Select Case Phase
+                Case 0 : Frames = 50
+                Case 1 : Frames = 200
+                Case 2 : Frames = 50
             End Select
-            For I As Integer = 0 To max - 1
+            For I As Integer = 0 To Frames - 1
                 ' A minimized window leaves the box zero-sized, which no bitmap can be: the last
                 ' bitmap is kept.
-                If (Bmp2.Width <> PictureBox.Width Or Bmp2.Height <> PictureBox.Height) And PictureBox.Width > 0 And PictureBox.Height > 0 Then
+                If (Canvas.Width <> PictureBox.Width Or Canvas.Height <> PictureBox.Height) And PictureBox.Width > 0 And PictureBox.Height > 0 Then
                     ' Cleared before disposal so the box never paints a disposed bitmap.
                     PictureBox.Image = Nothing
-                    Bmp2.Dispose()
-                    Bmp2 = New Bitmap(PictureBox.Width, PictureBox.Height)
+                    Canvas.Dispose()
+                    Canvas = New Bitmap(PictureBox.Width, PictureBox.Height)
                 End If
 
-                Dim DD As Double = CDbl(I) / CDbl(max) * 10
-                StatusLabel.Text = B & ":" & Format(DD, "0")
+                Dim Progress As Double = CDbl(I) / CDbl(Frames) * 10
+                StatusLabel.Text = FolderName & ":" & Format(Progress, "0")
 
-                If Q = 1 Then
-                    For Each ii As cItem In Items
-                        With ii
+                If Phase = 1 Then
+                    For Each Item As cItem In Items
+                        With Item
                             .Pos += Random.NextDouble / 50
-                            D = Math.Max(D, ii.Pos)
+                            Lead = Math.Max(Lead, Item.Pos)
                         End With
                     Next
 
-                    For Each ii As cItem In Items
-                        With ii
-                            DD = CDbl(I) / CDbl(max) * 1.8 - 0.9
+                    For Each Item As cItem In Items
+                        With Item
+                            Progress = CDbl(I) / CDbl(Frames) * 1.8 - 0.9
                             ' The leader sweeps from -0.9 to 0.891; the others trail by their gap.
-                            .PosX = DD - (D - ii.Pos)
+                            .PosX = Progress - (Lead - Item.Pos)
                         End With
                     Next
                 End If
 
-                Using g As Graphics = Graphics.FromImage(Bmp2)
-                    g.FillRectangle(SystemBrushes.Control, New Rectangle(0, 0, Bmp2.Width, Bmp2.Height))
+                Using g As Graphics = Graphics.FromImage(Canvas)
+                    g.FillRectangle(SystemBrushes.Control, New Rectangle(0, 0, Canvas.Width, Canvas.Height))
 
-                    For Each ii As cItem In Items
-                        ' Exact equality holds because D is copied from a Pos; tied items are all
-                        ' circled.
-                        ii.Draw(g, Bmp2, D = ii.Pos)
-                        If D = ii.Pos Then StatusLabel.Text = B & ":" & ii.Image.Tag
+                    For Each Item As cItem In Items
+                        ' Exact equality holds because Lead is copied from a Pos; tied items are
+                        ' all circled.
+                        Item.Draw(g, Canvas, Lead = Item.Pos)
+                        If Lead = Item.Pos Then StatusLabel.Text = FolderName & ":" & Item.Image.Tag
                     Next
                 End Using
-                PictureBox.Image = Bmp2
+                PictureBox.Image = Canvas
                 DoSleep(0.1)
             Next
         Next
-        For Each i2 As cItem In Items
-            i2.Image.Dispose()
+        For Each Item As cItem In Items
+            Item.Image.Dispose()
         Next
         PictureBox.Image = Nothing
-        Bmp2.Dispose()
+        Canvas.Dispose()
         Timer.Start()
     End Sub
 

@@ -69,7 +69,7 @@ Public Class BrinoDexTests
                     Application.DoEvents()
                 Loop
                 Seen.Add(Form.StatusLabel.Text)
-                Assert.Equal(2 - Round, Form.List.Count)
+                Assert.Equal(2 - Round, Form.Folders.Count)
                 If Round = 1 Then
                     ' Repaints the box after the round, then zeroes it as minimizing does on Windows.
                     Using Shot As New Bitmap(Form.PictureBox.Width, Form.PictureBox.Height)
