@@ -20,11 +20,11 @@ Public Class BrinoDex
         If Time = 0 Then
             Application.DoEvents()
         Else
-            Dim DT As Date = Now
+            Dim Started As Date = Now
             ' Converts seconds to ticks of 100 ns, so 0.1 s waits 1,000,000 ticks; the minimum of
             ' 1 tick keeps a positive wait.
             Time = Math.Max(1, Time * 1000 * 10 * 1000)
-            Do While Now.Subtract(DT).Ticks < Time
+            Do While Now.Subtract(Started).Ticks < Time
                 Application.DoEvents()
                 Thread.Sleep(10)
             Loop
@@ -152,19 +152,19 @@ Public Class BrinoDex
             Me.PosX = PosX
             Me.PosY = PosY
         End Sub
-        Public Sub Draw(ByVal g As Graphics, ByVal Bitmap As Bitmap, ByVal Flag As Boolean)
-            Dim Min As Integer = Math.Min(Bitmap.Width, Bitmap.Height)
-            Dim Max As Integer = Math.Min(Me.Image.Width, Me.Image.Height)
+        Public Sub Draw(ByVal g As Graphics, ByVal Canvas As Bitmap, ByVal Circled As Boolean)
+            Dim CanvasSide As Integer = Math.Min(Canvas.Width, Canvas.Height)
+            Dim PictureSide As Integer = Math.Min(Me.Image.Width, Me.Image.Height)
             ' The picture's shorter side becomes Size times the canvas's shorter side.
-            Dim wW As Integer = Min * Me.Size * (Me.Image.Width / Max)
-            Dim hH As Integer = Min * Me.Size * (Me.Image.Height / Max)
-            Dim pX As Integer = Me.PosX * (Bitmap.Width / 2) + Bitmap.Width / 2
+            Dim Width As Integer = CanvasSide * Me.Size * (Me.Image.Width / PictureSide)
+            Dim Height As Integer = CanvasSide * Me.Size * (Me.Image.Height / PictureSide)
+            Dim CenterX As Integer = Me.PosX * (Canvas.Width / 2) + Canvas.Width / 2
             ' Negated so a positive PosY is drawn above the centre.
-            Dim pY As Integer = -Me.PosY * (Bitmap.Height / 2) + Bitmap.Height / 2
-            g.DrawImage(Me.Image, New RectangleF(pX - wW / 2, pY - hH / 2, wW, hH), New RectangleF(0, 0, Me.Image.Width, Me.Image.Height), GraphicsUnit.Pixel)
-            If Flag Then
+            Dim CenterY As Integer = -Me.PosY * (Canvas.Height / 2) + Canvas.Height / 2
+            g.DrawImage(Me.Image, New RectangleF(CenterX - Width / 2, CenterY - Height / 2, Width, Height), New RectangleF(0, 0, Me.Image.Width, Me.Image.Height), GraphicsUnit.Pixel)
+            If Circled Then
                 Using p As New Pen(Color.Red, 3)
-                    g.DrawEllipse(p, New RectangleF(pX - wW / 2, pY - hH / 2, wW, hH))
+                    g.DrawEllipse(p, New RectangleF(CenterX - Width / 2, CenterY - Height / 2, Width, Height))
                 End Using
             End If
         End Sub
