@@ -23,7 +23,7 @@ Public Class BrinoDex
             Dim Started As Date = Now
             ' Converts seconds to ticks of 100 ns, so 0.1 s waits 1,000,000 ticks; the minimum of
             ' 1 tick keeps a positive wait.
-            Time = Math.Max(1, Time * 1000 * 10 * 1000)
+            Time = Math.Max(1, Time * TimeSpan.TicksPerSecond)
             Do While Now.Subtract(Started).Ticks < Time
                 Application.DoEvents()
                 Thread.Sleep(10)
@@ -72,7 +72,7 @@ Public Class BrinoDex
             ReDim Preserve Parts(1)
             Picture.Tag = IO.Path.GetFileNameWithoutExtension(Parts(1))
             ' Lanes sit 0.32 apart: I = 0 gives 0.64 and I = 4 gives -0.64.
-            Items.Add(New cItem(Picture, 0.15, -0.9, (-(I - 2)) * 0.32))
+            Items.Add(New cItem(Picture, 0.15, -0.9, (2 - I) * 0.32))
             ImgsList.RemoveAt(Index)
         Next
 
@@ -97,7 +97,7 @@ Public Class BrinoDex
                     Canvas = New Bitmap(PictureBox.Width, PictureBox.Height)
                 End If
 
-                Dim Progress As Double = CDbl(I) / CDbl(Frames) * 10
+                Dim Progress As Double = I / Frames * 10
                 StatusLabel.Text = FolderName & ":" & Format(Progress, "0")
 
                 If Phase = 1 Then
@@ -110,7 +110,7 @@ Public Class BrinoDex
 
                     For Each Item As cItem In Items
                         With Item
-                            Progress = CDbl(I) / CDbl(Frames) * 1.8 - 0.9
+                            Progress = I / Frames * 1.8 - 0.9
                             ' The leader sweeps from -0.9 to 0.891; the others trail by their gap.
                             .PosX = Progress - (Lead - Item.Pos)
                         End With
